@@ -437,7 +437,7 @@ Public Class DBPro
         retSql.AppendLine("FROM ")
         retSql.AppendLine("  スケジュールマスタ" & SystemProperty.SelectNumber & " ")
         retSql.AppendLine("WHERE  ")
-        retSql.AppendLine("  '" & sql & "'  ")
+        retSql.AppendLine("  " & sql & "  ")
 
         Try
             'SQL文を実行する
@@ -655,7 +655,7 @@ Public Class DBPro
         sb.AppendLine("   メモ = '" & EscapeSql(scheduleInfo.Memo) & "',")
         sb.AppendLine("   送信物件番号 = '" & EscapeSql(scheduleInfo.ContentsTransmittingHousing) & "'")
         sb.AppendLine("WHERE")
-        sb.AppendLine("   '" & sql & "'")
+        sb.AppendLine("   " & sql)
 
         Try
 
