@@ -52,7 +52,7 @@ Public Class DBPro
         Dim sql As New StringBuilder
 
         sql.AppendLine("INSERT ")
-        sql.AppendLine("INTO 送信済みリスト( ")
+        sql.AppendLine("INTO 送信済みリスト" & SystemProperty.SelectNumber & "( ")
         sql.AppendLine("  顧客番号, ")
         sql.AppendLine("  顧客コード, ")
         sql.AppendLine("  氏名, ")
@@ -457,7 +457,7 @@ Public Class DBPro
         Catch ex As Exception
             Logger.LogWrite("【GetSchedule】" & ex.Message, Logger.MessageType.Err, ex)
 
-            Return New ScheduleInfo
+            Return Nothing
         Finally
             'リーダーを閉じる処理
             MyBase.ReaderClose()
@@ -696,7 +696,7 @@ Public Class DBPro
         sql.AppendLine("  携帯送信2, ")
         sql.AppendLine("  携帯送信3")
         sql.AppendLine("FROM")
-        sql.AppendLine("  顧客マスタ ")
+        sql.AppendLine("  顧客マスタ" & SystemProperty.SelectNumber & " ")
         sql.AppendLine("WHERE")
 
         Try

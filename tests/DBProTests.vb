@@ -20,6 +20,16 @@ Public Class DBProTests
         Assert.Equal("2026/12/15", CStr(row("帯送信")))
         Assert.Equal(1L, CLng(row("成約済送信")))
         Assert.Equal(0L, CLng(row("商談中送信")))
+
+        Table("CREATE TABLE 送信済みリスト2 AS SELECT * FROM 送信済みリスト WHERE 0")
+        SystemProperty.SelectNumber = "2"
+        Dim info As SendResultInfo = SendResultDataSet.GetSendResultInfo(1)
+        db = New DBPro()
+        db.AddSendList(info)
+        info.Price = 2300
+        db.UpdateSendList(info)
+        db.DBClose()
+        Assert.Equal(2300.0, CDbl(Table("SELECT 価格 FROM 送信済みリスト2").Rows(0)("価格")))
     End Sub
 
     <Fact>
@@ -133,6 +143,10 @@ Public Class DBProTests
         Assert.Equal("c@example.com", CStr(dt.Select("顧客番号 = 3")(0)("Email")))
 
         Assert.Null(db.GetMailSendCustData("1,0 OR 1=1"))
+
+        Table("CREATE TABLE 顧客マスタ2 AS SELECT * FROM 顧客マスタ WHERE 顧客番号 = 3")
+        SystemProperty.SelectNumber = "2"
+        Assert.Equal(1, db.GetMailSendCustData("1, 3").Rows.Count)
         db.DBClose()
         Assert.Contains("GetMailSendCustData", Log)
     End Sub

@@ -50,6 +50,7 @@ Public MustInherit Class TestBase
 
     Public Sub Dispose() Implements IDisposable.Dispose
         SystemProperty.BaseDirectory = Environment.CurrentDirectory
+        SystemProperty.SelectNumber = String.Empty
         Directory.Delete(BaseDir, True)
     End Sub
 
