@@ -509,7 +509,6 @@ Public Class DBPro
     ''' <param name="custNo">顧客番号</param>
     Public Function GetMaxScheduleNo(ByVal custNo As Long) As Integer
         Dim sql As New StringBuilder
-        Dim ht As New Hashtable
 
         sql.AppendLine("SELECT ")
         sql.AppendLine("  顧客番号, ")
