@@ -72,8 +72,7 @@ Public Class SendResultDataSet
         ' Drops the trailing comma. Example: CustNo 101 with type "0", 102 with "1" and 103 with
         ' "2" build "101,103," and return "101,103". If no row is listed the length is 0 and
         ' Substring throws, so at least one customer of a type other than "1" must exist.
-        allNo = allNo.Substring(0, allNo.Length - 1)
-        Return allNo
+        Return allNo.Substring(0, allNo.Length - 1)
     End Function
 #End Region
 
@@ -83,15 +82,13 @@ Public Class SendResultDataSet
     ''' <returns>データ値</returns>
     ''' <remarks></remarks>
     Public Shared Function GetSendResultFildes(ByVal custId As Long, ByVal filedsName As String) As String
-        Dim value As String = Nothing
         Try
-            Dim dt As DataRow()
+            Dim dRows As DataRow()
             ' The Long is written into the filter as quoted text, e.g. custId 42 gives "CustNo =
-            ' '42'". No match leaves the array empty, dt(0) throws and the caller gets an empty
+            ' '42'". No match leaves the array empty, dRows(0) throws and the caller gets an empty
             ' string; with several matches the first is used.
-            dt = dsMailResult.Tables("CustSendResultList").Select("CustNo = '" & custId & "'")
-            value = dt(0).Item(filedsName).ToString()
-            Return value
+            dRows = dsMailResult.Tables("CustSendResultList").Select("CustNo = '" & custId & "'")
+            Return dRows(0).Item(filedsName).ToString()
         Catch ex As Exception
             Logger.LogWrite("【GetSendResultFildes】" + ex.Message, Logger.MessageType.Err, ex)
             Return String.Empty
@@ -131,10 +128,10 @@ Public Class SendResultDataSet
                 End Select
                 ' CustNo and HopeNum must hold numbers: an empty or non-numeric value throws and
                 ' the whole result becomes Nothing.
-                result.CustNo = CLng((dRows(0).Item("CustNo").ToString()))
+                result.CustNo = CLng(dRows(0).Item("CustNo").ToString())
                 result.CustCode = dRows(0).Item("CustCode").ToString()
                 result.CustName = dRows(0).Item("CustName").ToString()
-                result.HopeNum = CLng((dRows(0).Item("HopeNum").ToString()))
+                result.HopeNum = CLng(dRows(0).Item("HopeNum").ToString())
                 result.Rank = dRows(0).Item("Rank").ToString()
                 ' Flags are True only for exactly "1"; "0", empty or any other text reads as
                 ' False.
@@ -211,7 +208,7 @@ Public Class SendResultDataSet
                 ' The filter guarantees code "1", so the type is set directly. HopeNum is not read
                 ' here and stays 0.
                 item.SendResultType = SendResultInfo.DataType.NotSend
-                item.CustNo = CLng((dRow.Item("CustNo").ToString()))
+                item.CustNo = CLng(dRow.Item("CustNo").ToString())
                 item.CustCode = dRow.Item("CustCode").ToString()
                 item.CustName = dRow.Item("CustName").ToString()
                 item.Rank = dRow.Item("Rank").ToString()
