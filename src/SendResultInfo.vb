@@ -624,9 +624,7 @@ Public Class SharedMailParameter
     ''' <returns></returns>
     Shared Function GetTotalSendCount() As Integer
         ' PC and mobile entries are counted together, e.g. 3 PC and 2 mobile mails give 5.
-        Dim maxCount As Integer = mailInfoCollection.Count()
-        maxCount = maxCount + mobileMailInfoCollection.Count()
-        Return maxCount
+        Return mailInfoCollection.Count() + mobileMailInfoCollection.Count()
     End Function
 
 #End Region
